@@ -1,0 +1,20 @@
+Public Class SettingsTests
+    
+    ' Under Mono, Reset() brings back the defaults only once the instance has read its values.
+    Private Shared Function ResetSettings() As My.MySettings
+        Dim settings As New My.MySettings()
+        Dim loaded = settings.AutoHide
+        settings.Reset()
+        Return settings
+    End Function
+    
+    <Fact>
+    Public Sub SettingsResetSaveAndReadBack()
+        Dim settings = ResetSettings()
+        Assert.Equal({"", "", "", "", "0"}, {settings.SetF9, settings.SetF10, settings.SetF11, settings.SetF12, CStr(settings.AutoHide)})
+        settings.SetF9 = "a" : settings.SetF10 = "b" : settings.SetF11 = "c" : settings.SetF12 = "d" : settings.AutoHide = 7
+        settings.Save()
+        Dim again As New My.MySettings()
+        Assert.Equal({"a", "b", "c", "d", "7"}, {again.SetF9, again.SetF10, again.SetF11, again.SetF12, CStr(again.AutoHide)})
+    End Sub
+End Class
