@@ -17,4 +17,28 @@ Public Class SettingsTests
         Dim again As New My.MySettings()
         Assert.Equal({"a", "b", "c", "d", "7"}, {again.SetF9, again.SetF10, again.SetF11, again.SetF12, CStr(again.AutoHide)})
     End Sub
+    
+    <Fact>
+    Public Sub MainWindowSavesSettingsOnClose()
+        ResetSettings()
+        Dim main As New Thread(Sub()
+                                   Try
+                                       My.MyApplication.Main(New String() {})
+                                   Catch
+                                   End Try
+                               End Sub)
+        main.SetApartmentState(ApartmentState.STA)
+        main.Start()
+        Assert.True(SpinWait.SpinUntil(Function() Application.OpenForms.Count > 0 OrElse Not main.IsAlive, 30000) AndAlso main.IsAlive, "no main form")
+        Dim form As Form = Application.OpenForms(0)
+        form.BeginInvoke(New MethodInvoker(Sub()
+                                               My.Settings.SetF9 = "x"
+                                               My.Settings.AutoHide = 5
+                                               form.Close()
+                                           End Sub))
+        Assert.True(main.Join(30000), "program did not end")
+        Dim again As New My.MySettings()
+        Assert.Equal("x", again.SetF9)
+        Assert.Equal(5, again.AutoHide)
+    End Sub
 End Class
