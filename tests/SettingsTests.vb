@@ -21,15 +21,17 @@ Public Class SettingsTests
     <Fact>
     Public Sub MainWindowSavesSettingsOnClose()
         ResetSettings()
+        Dim failure As Exception = Nothing
         Dim main As New Thread(Sub()
                                    Try
                                        My.MyApplication.Main(New String() {})
-                                   Catch
+                                   Catch ex As Exception
+                                       failure = ex
                                    End Try
                                End Sub)
         main.SetApartmentState(ApartmentState.STA)
         main.Start()
-        Assert.True(SpinWait.SpinUntil(Function() Application.OpenForms.Count > 0 OrElse Not main.IsAlive, 30000) AndAlso main.IsAlive, "no main form")
+        Assert.True(SpinWait.SpinUntil(Function() Application.OpenForms.Count > 0 OrElse Not main.IsAlive, 30000) AndAlso main.IsAlive, "no main form " & failure?.ToString())
         Dim form As Form = Application.OpenForms(0)
         form.BeginInvoke(New MethodInvoker(Sub()
                                                My.Settings.SetF9 = "x"
